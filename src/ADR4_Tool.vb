@@ -189,6 +189,29 @@ Partial Public Class ADR4_Tool
 
         End If
     End Sub
+    Private Sub Timer3_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
+        For Each PortName As String In System.IO.Ports.SerialPort.GetPortNames()
+            If Not ComboBox1.Items.Contains(PortName) Then ComboBox1.Items.Add(PortName)
+        Next
+        Button1.Enabled = ComboBox1.Items.Count > 0
+    End Sub
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        If Me.SerialPort1.BytesToRead > 0 Then
+            readBuffer = Me.SerialPort1.ReadExisting()
+            DoUpdate(sender, e)
+        End If
+    End Sub
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click, Button3.Click, Button2.Click, Button21.Click
+        Dim WriteError As Exception
+        Try
+            If sender Is Button4 Then Me.SerialPort1.WriteLine("CarID," + TextBox5.Text)
+            If sender Is Button3 Then Me.SerialPort1.WriteLine("TrackName," + TextBox5.Text)
+            If sender Is Button2 Then Me.SerialPort1.WriteLine("DriverName," + TextBox5.Text)
+            If sender Is Button21 Then Me.SerialPort1.WriteLine("Accident")
+        Catch WriteError
+            MsgBox("Error Write: " + WriteError.Message)
+        End Try
+    End Sub
     ''' <summary>
     ''' This has the EventHandler signature so it can be passed to Invoke. The serial port's receive
     ''' event runs off the UI thread, and TextBox1 must be touched on the UI thread.

@@ -1,0 +1,30 @@
+/* Stand-in helper for the ADR4 unit: preloaded into the tool so that Mono's SerialPort.Open
+   can open the unit's pseudo-terminal, which has no modem lines. It answers the modem-line
+   ioctls (DTR, RTS) on a pseudo-terminal with success and passes every other call on. */
+#define _GNU_SOURCE
+#include <dlfcn.h>
+#include <stdarg.h>
+#include <sys/ioctl.h>
+#include <sys/stat.h>
+#include <sys/sysmacros.h>
+
+int ioctl(int fd, unsigned long request, ...)
+{
+	static int (*real_ioctl)(int, unsigned long, void *);
+	struct stat st;
+	va_list ap;
+	void *arg;
+
+	va_start(ap, request);
+	arg = va_arg(ap, void *);
+	va_end(ap);
+	if (!real_ioctl)
+		real_ioctl = (int (*)(int, unsigned long, void *))dlsym(RTLD_NEXT, "ioctl");
+	if ((request == TIOCMGET || request == TIOCMSET || request == TIOCMBIS || request == TIOCMBIC) &&
+	    fstat(fd, &st) == 0 && S_ISCHR(st.st_mode) && major(st.st_rdev) >= 136 && major(st.st_rdev) <= 143) {
+		if (request == TIOCMGET)
+			*(int *)arg = 0;
+		return 0;
+	}
+	return real_ioctl(fd, request, arg);
+}
