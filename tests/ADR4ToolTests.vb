@@ -37,8 +37,16 @@ Public Class ADR4ToolTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Closer.Dispose()
-        Tool.Dispose()
+        Closer?.Dispose()
+        Tool?.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Program_StartsWithItsMainWindow()
+        Using Program As Process = Process.Start("mono", GetType(ADR4_Tool).Assembly.Location)
+            Assert.False(Program.WaitForExit(5000))
+            Program.Kill()
+        End Using
     End Sub
 
     <Theory>
