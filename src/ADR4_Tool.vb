@@ -139,6 +139,7 @@ Partial Public Class ADR4_Tool
     Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim PortOpenError As Exception
         Dim ComError As Exception
+        Dim CloseError As Exception
         Init = 0
         ' The button caption is the connection state, so both captions must stay in step with the
         ' strings compared here.
@@ -174,17 +175,19 @@ Partial Public Class ADR4_Tool
             End If
 
         Else
-            ' Any exception here is ignored. Steps after the failing call are skipped, so the
-            ' caption can stay "Disconnect".
+            ' An exception here is reported, and the port is still closed and the timers swapped
+            ' back, so a unit that was unplugged can be connected again.
             Try
                 comOpen = False
                 Timer1.Enabled = False
                 Me.SerialPort1.DiscardInBuffer()
+            Catch CloseError
+                MsgBox("Error Close: " + CloseError.Message)
+            Finally
                 Me.SerialPort1.Dispose()
                 Me.SerialPort1.Close()
                 Button1.Text = "Connect"
                 Timer3.Enabled = True
-            Catch
             End Try
 
         End If
@@ -196,10 +199,16 @@ Partial Public Class ADR4_Tool
         Button1.Enabled = ComboBox1.Items.Count > 0
     End Sub
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        If Me.SerialPort1.BytesToRead > 0 Then
-            readBuffer = Me.SerialPort1.ReadExisting()
-            DoUpdate(sender, e)
-        End If
+        Dim ReadError As Exception
+        Try
+            If Me.SerialPort1.BytesToRead > 0 Then
+                readBuffer = Me.SerialPort1.ReadExisting()
+                DoUpdate(sender, e)
+            End If
+        Catch ReadError
+            Timer1.Enabled = False
+            MsgBox("Error Read: " + ReadError.Message)
+        End Try
     End Sub
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click, Button3.Click, Button2.Click, Button21.Click
         Dim WriteError As Exception

@@ -101,6 +101,27 @@ Public Class ADR4ToolTests
     End Sub
 
     <Fact>
+    Public Sub Button1_Disconnects_AfterTheUnitIsUnplugged()
+        ShowTool(Nothing)
+        Dim Unplugged As String = System.IO.Path.GetFullPath("ttyUSB")
+        Using Unit As Process = Process.Start("socat", "pty,raw,echo=0,link=" + Unplugged + " PIPE")
+            WaitFor(Function() System.IO.File.Exists(Unplugged))
+            Tool.ComboBox1.Items.Add(Unplugged)
+            WaitFor(Function() Tool.Button1.Enabled)
+            Tool.ComboBox1.SelectedItem = Unplugged
+            Tool.Button1.PerformClick()
+            Unit.Kill()
+        End Using
+        WaitFor(Function() Dialogs = 2)
+        Assert.False(Tool.Timer1.Enabled)
+        Tool.Button1.PerformClick()
+        Assert.Equal(3, Dialogs)
+        Assert.False(Tool.SerialPort1.IsOpen)
+        Assert.Equal("Connect", Tool.Button1.Text)
+        Assert.True(Tool.Timer3.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub Form1_FormClosing_ReleasesPort()
         ShowTool(Nothing)
         Connect()
